@@ -1,0 +1,4 @@
+Public Class frmAdmin
+
+
+End Class
