@@ -17,7 +17,7 @@ Module modPowerShell
         End Try
     End Sub
 
-    Private Function WriteTextToFile(sText As String, sFile As String) As Boolean
+    Public Function WriteTextToFile(sText As String, sFile As String) As Boolean
         Dim bSuccess As Boolean = False
         Try
             Dim objFileInfo As System.IO.FileInfo
