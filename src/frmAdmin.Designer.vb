@@ -34,6 +34,9 @@ Partial Class frmAdmin
         Me.GroupBoxLocation = New System.Windows.Forms.GroupBox()
         Me.txtLocation = New System.Windows.Forms.TextBox()
         Me.GroupBoxInstall = New System.Windows.Forms.GroupBox()
+        Me.cmdRustDesk = New System.Windows.Forms.Button()
+        Me.cmdRustDeskAuto = New System.Windows.Forms.Button()
+        Me.cmdAnyDesk = New System.Windows.Forms.Button()
         Me.GroupBoxID.SuspendLayout()
         Me.GroupBoxPassword.SuspendLayout()
         Me.GroupBoxLocation.SuspendLayout()
@@ -133,12 +136,42 @@ Partial Class frmAdmin
         '
         'GroupBoxInstall
         '
+        Me.GroupBoxInstall.Controls.Add(Me.cmdRustDesk)
+        Me.GroupBoxInstall.Controls.Add(Me.cmdRustDeskAuto)
+        Me.GroupBoxInstall.Controls.Add(Me.cmdAnyDesk)
         Me.GroupBoxInstall.Location = New System.Drawing.Point(13, 182)
         Me.GroupBoxInstall.Name = "GroupBoxInstall"
         Me.GroupBoxInstall.Size = New System.Drawing.Size(500, 111)
         Me.GroupBoxInstall.TabIndex = 8
         Me.GroupBoxInstall.TabStop = False
         Me.GroupBoxInstall.Text = "Install"
+        '
+        'cmdRustDesk
+        '
+        Me.cmdRustDesk.Location = New System.Drawing.Point(17, 40)
+        Me.cmdRustDesk.Name = "cmdRustDesk"
+        Me.cmdRustDesk.Size = New System.Drawing.Size(150, 30)
+        Me.cmdRustDesk.TabIndex = 0
+        Me.cmdRustDesk.Text = "RustDesk"
+        Me.cmdRustDesk.UseVisualStyleBackColor = True
+        '
+        'cmdRustDeskAuto
+        '
+        Me.cmdRustDeskAuto.Location = New System.Drawing.Point(175, 40)
+        Me.cmdRustDeskAuto.Name = "cmdRustDeskAuto"
+        Me.cmdRustDeskAuto.Size = New System.Drawing.Size(150, 30)
+        Me.cmdRustDeskAuto.TabIndex = 1
+        Me.cmdRustDeskAuto.Text = "RustDesk Automatic"
+        Me.cmdRustDeskAuto.UseVisualStyleBackColor = True
+        '
+        'cmdAnyDesk
+        '
+        Me.cmdAnyDesk.Location = New System.Drawing.Point(333, 40)
+        Me.cmdAnyDesk.Name = "cmdAnyDesk"
+        Me.cmdAnyDesk.Size = New System.Drawing.Size(150, 30)
+        Me.cmdAnyDesk.TabIndex = 2
+        Me.cmdAnyDesk.Text = "AnyDesk"
+        Me.cmdAnyDesk.UseVisualStyleBackColor = True
         '
         'frmAdmin
         '
@@ -176,4 +209,7 @@ Partial Class frmAdmin
     Friend WithEvents GroupBoxLocation As GroupBox
     Friend WithEvents txtLocation As TextBox
     Friend WithEvents GroupBoxInstall As GroupBox
+    Friend WithEvents cmdRustDesk As Button
+    Friend WithEvents cmdRustDeskAuto As Button
+    Friend WithEvents cmdAnyDesk As Button
 End Class

@@ -10,7 +10,11 @@ Public Class frmAnyDesk
     Private msModuleName As String = "frmAnyDesk"
 
     Private Sub frmAnyDesk_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
+        GetPathOfAnyDesk(msAnyDeskPath, msAnyDeskEXE)
+        If My.Application.CommandLineArgs.Contains("INSTALL") Then
+            'relaunched elevated to install
+            cmdInstall_Click(sender, e)
+        End If
     End Sub
 
     Private Sub cmdRun_Click(sender As Object, e As EventArgs) Handles cmdRun.Click
@@ -66,6 +70,16 @@ Public Class frmAnyDesk
         Try
             If IAmElevated() Then
                 SetStatus("Installing AnyDesk...")
+                RunThisElevated(msTargetForDownloadUpdateFile, "--install """ & ReadPathInRegistry() & """ --start-with-win --silent", False, True, True)
+                GetPathOfAnyDesk(msAnyDeskPath, msAnyDeskEXE)
+                If frmPassword.LoadTheForm(msPassword, Me) Then
+                    SetThePassword()
+                End If
+                If System.IO.File.Exists(msAnyDeskEXE) Then
+                    SetStatus("AnyDesk Installed.")
+                Else
+                    SetStatus("AnyDesk Not Installed.", System.Drawing.Color.LightPink)
+                End If
             Else
                 RunThisElevated(My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe", "INSTALL", True, False, True)
             End If

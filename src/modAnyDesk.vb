@@ -96,6 +96,7 @@ Module modAnyDesk
                     File.Delete(sTarget)
                 End If
             End If
+            Directory.CreateDirectory(Path.GetDirectoryName(sTarget))
             Using WC As New WebClient
 
                 WC.DownloadFile(sSource, sTarget)
