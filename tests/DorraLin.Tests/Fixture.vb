@@ -3,8 +3,8 @@ Imports System.Net
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' What every test starts from: TEMP in a scratch folder of this run, and the stand-in
-''' download server reached as the proxy, so the code's URLs stay as they are.
+''' What every test starts from: TEMP and Mono's registry in a scratch folder of this run, and the
+''' stand-in download server reached as the proxy, so the code's URLs stay as they are.
 ''' </summary>
 Public MustInherit Class Fixture
     Protected Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "DorraLin.Tests." & Process.GetCurrentProcess().Id)
@@ -15,6 +15,7 @@ Public MustInherit Class Fixture
 
     Protected Sub New()
         Environment.SetEnvironmentVariable("TEMP", Directory.CreateDirectory(Path.Combine(Root, "temp")).FullName)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "registry"))
         If moServer Is Nothing Then moServer = DownloadServer.Start(0, StandIn)
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(moServer.LocalEndpoint, IPEndPoint).Port)
     End Sub
