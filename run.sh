@@ -14,10 +14,10 @@ start)
   # c:\Zaldatia\AnyDesk can't be made here, so name one in this user's home.
   key=/etc/mono/registry/LocalMachine/software/wow6432node/microsoft/windows/currentversion/uninstall/anydesk
   [ -f $key/values.xml ] || { mkdir -p $key; printf '<values>\n<value name="InstallLocation"\ntype="string">%s</value>\n</values>\n' "$HOME/AnyDesk" > $key/values.xml; }
-  port="${DORRALIN_PROXY_PORT:-18080}"
+  port=18080
   mono stubs/DownloadServer/$out/DownloadServer.exe "$port" stubs/RemoteDesktop/$out/RemoteDesktop.exe &
   server=$!
-  trap 'kill $server' EXIT
+  trap 'kill $server 2>/dev/null || true' EXIT
   export http_proxy="http://127.0.0.1:$port"
   if [ -z "${DISPLAY:-}" ]; then x="xvfb-run -a -s '-screen 0 1024x768x24'"; else x=; fi
   eval $x mono src/$out/DorraLin.exe '"${@:2}"'
@@ -25,6 +25,7 @@ start)
 test)
   build tests/DorraLin.Tests
   runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+  rm -f "$TEMP/DorraLin.Tests.xml"
   xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" tests/DorraLin.Tests/$out/DorraLin.Tests.dll -noshadow -xml "$TEMP/DorraLin.Tests.xml" || failed=$?
   a=$(grep -o '<assembly [^>]*>' "$TEMP/DorraLin.Tests.xml")
   n() { echo "$a" | sed -E "s/.* $1=\"([0-9]+)\".*/\1/"; }
