@@ -6,6 +6,7 @@ Public Class Downloader_class
     Private WithEvents wc As New WebClient
     Private moProgressbar As Object
     Private moStatusLabel As Object
+    Private mbDownloadFailed As Boolean = False
 
 
     Private Sub Wait(WaitInSeconds As Integer)
@@ -74,6 +75,7 @@ Public Class Downloader_class
             While wc IsNot Nothing And wc.IsBusy
 11:             Wait(1)
             End While
+            If mbDownloadFailed Then Exit Sub
 
 
 12:
@@ -123,7 +125,12 @@ Public Class Downloader_class
             moProgressbar.Visible = False
             moProgressbar.Value = 0
 
-            SetStatus("Download Complete.")
+            If e.Error IsNot Nothing OrElse e.Cancelled Then
+                mbDownloadFailed = True
+                SetStatus("Download Failed.", Color.LightPink)
+            Else
+                SetStatus("Download Complete.")
+            End If
 
             Me.Finalize()
 
@@ -136,12 +143,13 @@ Public Class Downloader_class
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "HEAD"
         Try
-            Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-            If response.StatusCode.ToString() = "OK" Then
-                Return True
-            Else
-                Return False
-            End If
+            Using response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+                If response.StatusCode.ToString() = "OK" Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch
             Return False
         End Try

@@ -1,7 +1,8 @@
 Public Class frmInstall
     Private msModuleName As String = "frmInstall"
     Private sTargetForDownloadUpdateFile As String = GetDownloadsFolder() & "\RustDesk_Install.exe"
-    Private sRenamedInstallPath As String = DoubleQuoteMyPath(Environment.GetEnvironmentVariable("TEMP") & "\rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe")
+    Private sRenamedInstallPath As String = Environment.GetEnvironmentVariable("TEMP") & "\rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe"
+    Private msRustDeskPassword As String = ""
     Public Function SetStatus(ByVal sText As String, Optional ByVal cBackColor As System.Drawing.Color = Nothing) As Boolean
         SetStatus = False
         Try
@@ -84,6 +85,7 @@ Public Class frmInstall
                 Me.PictureBoxWait.Visible = False
             End If
 
+            Return True
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "LoadTheForm", ex.Message, Erl)
         End Try
@@ -148,10 +150,8 @@ Public Class frmInstall
         Try
             TimerRefresh.Enabled = False
 
-            Dim sFullBatchFileName As String = DoubleQuoteMyPath(Environment.GetEnvironmentVariable("TEMP") & "\InstallRustDesk.bat")
+            Dim sFullBatchFileName As String = Environment.GetEnvironmentVariable("TEMP") & "\InstallRustDesk.bat"
             Dim sCodeToUse As String = """" & sRenamedInstallPath & """"
-
-            RunThisElevated(sCodeToUse, "", False, False, True)
 
             Dim s As String = ""
             s &= "@echo off" & vbCrLf
@@ -174,10 +174,13 @@ Public Class frmInstall
     Private Sub SetPassword()
         Try
             TimerRefresh.Enabled = False
-            RunMyProcess(gsRustDesk_Path, "--password YOUR_PASSWORD", True, "")
-            chkSetPassword.Checked = True
-            chkSetPassword.BackColor = Color.LightGreen
+            If msRustDeskPassword = "" Then frmPassword.LoadTheForm(msRustDeskPassword, Me)
+            If msRustDeskPassword <> "" AndAlso RunMyProcess(gsRustDesk_Path, "--password """ & Replace(msRustDeskPassword, """", "\""") & """", True, "") Then
+                chkSetPassword.Checked = True
+                chkSetPassword.BackColor = Color.LightGreen
+            End If
         Catch ex As Exception
+            WriteToErrorLog(msModuleName, "SetPassword", ex.Message, Erl)
         Finally
             MouseGo(Me)
             TimerRefresh.Enabled = True
@@ -295,7 +298,7 @@ Public Class frmInstall
                     SetStatus("Installing...", Color.Yellow)
 
                     'make the downloaded file easier to deal with
-                    Dim sRenamedInstallPath As String = DoubleQuoteMyPath(Environment.GetEnvironmentVariable("TEMP") & "\rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe")
+                    Dim sRenamedInstallPath As String = Environment.GetEnvironmentVariable("TEMP") & "\rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe"
                     IO.File.Copy(sTargetForDownloadUpdateFile, sRenamedInstallPath, True)
 
                     RunThisElevated(sRenamedInstallPath, "--silent-install", False, True, True)
@@ -304,7 +307,7 @@ Public Class frmInstall
                     If IO.File.Exists(gsRustDesk_Path) Then
                         'set the password
                         SetStatus("Setting Up...", Color.Yellow)
-                        RunMyProcess(gsRustDesk_Path, "--password YOUR_PASSWORD", True, "")
+                        Call SetPassword()
 
                         Wait(2)
 

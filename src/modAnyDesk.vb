@@ -40,7 +40,7 @@ Module modAnyDesk
             IO.File.Delete(sTempFile)
 
         Catch ex As Exception
-
+            WriteToErrorLog(msModuleName, "SetThePassword", ex.Message, Erl())
         End Try
     End Sub
 

@@ -170,10 +170,11 @@ Module modPowerShell
             End If
             proc.Verb = "runas"
 
-            Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(proc)
-            If bWaitForExit Then
-                p.WaitForExit()
-            End If
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(proc)
+                If bWaitForExit Then
+                    p.WaitForExit()
+                End If
+            End Using
 
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "RunThisElevated", ex.Message, Erl())
@@ -196,10 +197,12 @@ Module modPowerShell
         Try
 
             Dim Builder As New System.Text.StringBuilder
-            Dim MyResults As System.Collections.ObjectModel.Collection(Of String) = System.Management.Automation.PowerShell.Create().AddScript(MyScript).AddCommand("out-String").Invoke(Of String)()
-            For Each Line As String In MyResults
-                Builder.AppendLine(Line)
-            Next
+            Using MyPowerShell As System.Management.Automation.PowerShell = System.Management.Automation.PowerShell.Create()
+                Dim MyResults As System.Collections.ObjectModel.Collection(Of String) = MyPowerShell.AddScript(MyScript).AddCommand("out-String").Invoke(Of String)()
+                For Each Line As String In MyResults
+                    Builder.AppendLine(Line)
+                Next
+            End Using
 
             Results = Builder.ToString
         Catch ex As Exception

@@ -32,6 +32,7 @@ Module modService
                            Optional ByVal sPassword As String = "", Optional ByVal sDisplayName As String = "",
                            Optional ByVal sDescription As String = "") As Boolean
         ServiceControl = False
+        Dim ServiceCtrller As ServiceProcess.ServiceController = Nothing
         Try
             ' This routine will perform various services on the Identity Manager Service Component
             ' Service names can be: IdmProv, IdmPushMe
@@ -39,7 +40,7 @@ Module modService
             Dim sServiceStartupEXE As String = modProgram.DoubleQuoteMyPath(My.Application.Info.DirectoryPath & "\" & ServiceName & ".exe")
             Dim sParamsDoubleQuotes As String = modProgram.DoubleQuoteMyPath(My.Application.Info.DirectoryPath)
             Dim TimeoutTimeSpan As TimeSpan = TimeSpan.FromSeconds(30) ' 30 Second Timeout
-            Dim ServiceCtrller As New ServiceProcess.ServiceController(ServiceName)
+            ServiceCtrller = New ServiceProcess.ServiceController(ServiceName)
 
             ' An empty machine name leaves the controller on the local machine.
             If sMachineName <> "" Then ServiceCtrller.MachineName = sMachineName
@@ -128,14 +129,14 @@ Module modService
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "ServiceControl", ex.Message, Erl)
         Finally
-
+            If ServiceCtrller IsNot Nothing Then ServiceCtrller.Dispose()
         End Try
     End Function
 
     Public Function ServiceIsRunning(ByVal sServiceName As String) As Boolean
         ServiceIsRunning = False
+        Dim sc As New ServiceProcess.ServiceController
         Try
-            Dim sc As New ServiceProcess.ServiceController
             sc.ServiceName = sServiceName
             sc.MachineName = "."
             ' Refresh makes the status read fresh from the service manager. A name that does not
@@ -144,9 +145,10 @@ Module modService
             If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
                 ServiceIsRunning = True
             End If
-            sc = Nothing
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "ServiceIsRunning", ex.Message, Erl)
+        Finally
+            sc.Dispose()
         End Try
     End Function
 
@@ -156,8 +158,8 @@ Module modService
     ''' </summary>
     Public Function ReturnServiceStatus(ByVal sServiceName As String, Optional ByRef oStatus As ServiceProcess.ServiceControllerStatus = Nothing) As String
         ReturnServiceStatus = ""
+        Dim sc As New ServiceProcess.ServiceController
         Try
-            Dim sc As New ServiceProcess.ServiceController
             sc.ServiceName = sServiceName
             sc.MachineName = "."
             sc.Refresh()
@@ -181,10 +183,11 @@ Module modService
                 Case Else
                     ReturnServiceStatus = "Error"
             End Select
-            sc = Nothing
         Catch ex As Exception
             ' Failures here are only printed to the debug output, not written to the error log.
             Debug.Print(ex.Message)
+        Finally
+            sc.Dispose()
         End Try
     End Function
 

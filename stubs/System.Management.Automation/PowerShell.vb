@@ -2,6 +2,7 @@
 ' .NET Framework 4.8 here: it hands the script, piped into the added commands, to pwsh (the dotnet
 ' tool PowerShell) and returns what pwsh prints, line by line.
 Public Class PowerShell
+    Implements IDisposable
     Private ReadOnly mCommands As New List(Of String)
 
     Public Shared Function Create() As PowerShell
@@ -34,4 +35,8 @@ Public Class PowerShell
         End Using
         Return oResults
     End Function
+
+    ''' <summary>Each Invoke's pwsh has ended and been released by then: nothing is left to release.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 End Class

@@ -28,6 +28,26 @@ Public Class AnyDeskTests
             oInstall.Show()
             oInstall.cmdDownload.PerformClick()
             Assert.Equal("Cannot Reach URL.", oInstall.lblStatus.Text)
+
+            'found by the check, then refused
+            Dim oHeadOnly As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            oHeadOnly.Start()
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CType(oHeadOnly.LocalEndpoint, Net.IPEndPoint).Port)
+            Dim oServer As New Threading.Thread(Sub()
+                                                    For i = 1 To 2
+                                                        Using oClient = oHeadOnly.AcceptTcpClient(), oReader As New StreamReader(oClient.GetStream())
+                                                            Dim sStatus As String = If(oReader.ReadLine().StartsWith("HEAD"), "200 OK", "404 Not Found")
+                                                            Do While oReader.ReadLine() <> ""
+                                                            Loop
+                                                            Dim abAnswer As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 " & sStatus & vbCrLf & "Content-Length: 0" & vbCrLf & vbCrLf)
+                                                            oClient.GetStream().Write(abAnswer, 0, abAnswer.Length)
+                                                        End Using
+                                                    Next
+                                                End Sub) With {.IsBackground = True}
+            oServer.Start()
+            oInstall.cmdDownload.PerformClick()
+            oHeadOnly.Stop()
+            Assert.Equal("Download Failed.", oInstall.lblStatus.Text)
         End Using
     End Sub
 

@@ -37,6 +37,7 @@ Public Class RustDeskTests
 
     <Fact>
     Public Sub PrepareMakesTheRenamedCopyInTemp()
+        Environment.SetEnvironmentVariable("TEMP", Directory.CreateDirectory(Path.Combine(Root, "temp with space")).FullName)
         Dim sRenamed As String = Path.Combine(Environment.GetEnvironmentVariable("TEMP"), "rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe")
         File.Delete(sRenamed)
         Directory.CreateDirectory(Path.GetDirectoryName(msDownloaded))
@@ -62,12 +63,21 @@ Public Class RustDeskTests
     End Sub
 
     <Fact>
-    Public Sub SetPasswordRunsRustDeskWithPassword()
+    Public Sub SetPasswordRunsRustDeskWithTheAskedPassword()
         Dim sRustDesk As String = InstalledStandIn("RustDesk.exe")
         Using oForm As frmInstall = OpenInstall(sRustDesk)
             Assert.True(WaitFor(Function() oForm.cmdSetPassword.Enabled))
+            WhenShown(Of frmPassword)(Sub(f) f.Close())
             oForm.cmdSetPassword.PerformClick()
-            Assert.Contains(" --password YOUR_PASSWORD", LogOf(sRustDesk))
+            Assert.Equal("", LogOf(sRustDesk))
+            Assert.False(oForm.chkSetPassword.Checked)
+
+            WhenShown(Of frmPassword)(Sub(f)
+                                          f.TextBox1.Text = "typed ""secret"""
+                                          f.Button1.PerformClick()
+                                      End Sub)
+            oForm.cmdSetPassword.PerformClick()
+            Assert.EndsWith(" --password ""typed ""secret""""" & vbCrLf, LogOf(sRustDesk))
             Assert.True(oForm.chkSetPassword.Checked)
         End Using
     End Sub
@@ -77,12 +87,16 @@ Public Class RustDeskTests
         Dim sRustDesk As String = InstalledStandIn("RustDesk.exe")
         Registry.SetValue(AppPathKey, "", sRustDesk)
         File.Delete(msDownloaded)
+        WhenShown(Of frmPassword)(Sub(f)
+                                      f.TextBox1.Text = "asked once"
+                                      f.Button1.PerformClick()
+                                  End Sub)
         Using oAdmin As New frmAdmin()
             oAdmin.Show()
             oAdmin.cmdRustDeskAuto.PerformClick()
             Assert.True(File.Exists(msDownloaded))
             Assert.True(File.Exists(Path.Combine(Environment.GetEnvironmentVariable("TEMP"), "rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe")))
-            Assert.Equal(3, Text.RegularExpressions.Regex.Matches(LogOf(sRustDesk), "--password YOUR_PASSWORD").Count)
+            Assert.Equal(3, Text.RegularExpressions.Regex.Matches(LogOf(sRustDesk), "--password ""asked once""").Count)
             Assert.Empty(Application.OpenForms.OfType(Of frmInstall))
         End Using
     End Sub
