@@ -32,7 +32,7 @@ Public Class frmAnyDesk
             Dim sURL As String
             Me.Cursor = Cursors.WaitCursor
             SetStatus("Downloading AnyDesk...")
-            sURL = "http://downloads.example/zips/tools/anydesk/anydesk.exe"
+            sURL = "https://downloads.example/zips/tools/anydesk/anydesk.exe"
             Dim sFile As String = ""
             If DownloadMyFile(sURL, sFile, True) Then
                 SetStatus("Download Complete.")

@@ -118,7 +118,7 @@ Public Class frmInstall
         Try
             Me.Cursor = Cursors.WaitCursor
 
-            Dim sRemoteFileToDownload As String = "http://support.example/zips/Tools/RustDesk/RustDesk_Install.exe"
+            Dim sRemoteFileToDownload As String = "https://support.example/zips/Tools/RustDesk/RustDesk_Install.exe"
             Dim sTargetForDownloadFile As String = sTargetForDownloadUpdateFile
 
             'Go get the file

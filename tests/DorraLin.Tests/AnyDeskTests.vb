@@ -29,18 +29,18 @@ Public Class AnyDeskTests
             oInstall.cmdDownload.PerformClick()
             Assert.Equal("Cannot Reach URL.", oInstall.lblStatus.Text)
 
-            'found by the check, then refused
+            'found by the check, then refused: a server that answers HEAD and not GET in its TLS tunnel
             Dim oHeadOnly As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
             oHeadOnly.Start()
             Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CType(oHeadOnly.LocalEndpoint, Net.IPEndPoint).Port)
+            Dim oCertificate As New Security.Cryptography.X509Certificates.X509Certificate2(Environment.GetEnvironmentVariable("STANDIN_CERTIFICATE"), "")
             Dim oServer As New Threading.Thread(Sub()
                                                     For i = 1 To 2
-                                                        Using oClient = oHeadOnly.AcceptTcpClient(), oReader As New StreamReader(oClient.GetStream())
-                                                            Dim sStatus As String = If(oReader.ReadLine().StartsWith("HEAD"), "200 OK", "404 Not Found")
-                                                            Do While oReader.ReadLine() <> ""
-                                                            Loop
-                                                            Dim abAnswer As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 " & sStatus & vbCrLf & "Content-Length: 0" & vbCrLf & vbCrLf)
-                                                            oClient.GetStream().Write(abAnswer, 0, abAnswer.Length)
+                                                        Using oClient = oHeadOnly.AcceptTcpClient(), oTunnel As New Net.Security.SslStream(oClient.GetStream())
+                                                            ReadHead(oClient.GetStream())
+                                                            Answer(oClient.GetStream(), "200 Connection established")
+                                                            oTunnel.AuthenticateAsServer(oCertificate)
+                                                            Answer(oTunnel, If(ReadHead(oTunnel).StartsWith("HEAD"), "200 OK", "404 Not Found"))
                                                         End Using
                                                     Next
                                                 End Sub) With {.IsBackground = True}
@@ -49,6 +49,21 @@ Public Class AnyDeskTests
             oHeadOnly.Stop()
             Assert.Equal("Download Failed.", oInstall.lblStatus.Text)
         End Using
+    End Sub
+
+    ''' <summary>Reads a request's head and returns its first line.</summary>
+    Private Shared Function ReadHead(oStream As Stream) As String
+        Dim oReader As New StreamReader(oStream)
+        Dim sFirst As String = oReader.ReadLine()
+        Do While oReader.ReadLine() <> ""
+        Loop
+        Return sFirst
+    End Function
+
+    ''' <summary>Answers with the status and no body.</summary>
+    Private Shared Sub Answer(oStream As Stream, sStatus As String)
+        Dim abAnswer As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 " & sStatus & vbCrLf & "Content-Length: 0" & vbCrLf & vbCrLf)
+        oStream.Write(abAnswer, 0, abAnswer.Length)
     End Sub
 
     <Fact>

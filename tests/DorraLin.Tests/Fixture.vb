@@ -16,7 +16,7 @@ Public MustInherit Class Fixture
     Protected Sub New()
         Environment.SetEnvironmentVariable("TEMP", Directory.CreateDirectory(Path.Combine(Root, "temp")).FullName)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "registry"))
-        If moServer Is Nothing Then moServer = DownloadServer.Start(0, StandIn)
+        If moServer Is Nothing Then moServer = DownloadServer.Start(0, StandIn, Environment.GetEnvironmentVariable("STANDIN_CERTIFICATE"))
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(moServer.LocalEndpoint, IPEndPoint).Port)
     End Sub
 
