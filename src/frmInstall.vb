@@ -23,7 +23,7 @@ Public Class frmInstall
             WriteToErrorLog(msModuleName, "SetStatus", ex.Message, Erl)
         End Try
     End Function
-    Private Sub CleaTheForm()
+    Private Sub ClearTheForm()
         'reset the form
         chkDownload.Checked = False
         chkDownload.BackColor = SystemColors.Control
@@ -54,7 +54,7 @@ Public Class frmInstall
             Me.Left = CallingForm.Left + (CallingForm.Width / 2 + Me.Width / 2) - Me.Width
 
             'clean the form
-            CleaTheForm()
+            ClearTheForm()
 
             'do we want to run this autonomously
             If bAuto Then
