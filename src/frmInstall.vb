@@ -119,10 +119,9 @@ Public Class frmInstall
             Me.Cursor = Cursors.WaitCursor
 
             Dim sRemoteFileToDownload As String = "https://support.example/zips/Tools/RustDesk/RustDesk_Install.exe"
-            Dim sTargetForDownloadFile As String = sTargetForDownloadUpdateFile
 
             'Go get the file
-            Dim ProgramDownload As Downloader_class = New Downloader_class(sRemoteFileToDownload, sTargetForDownloadFile, ProgressBar1, lblStatus, True, False, False)
+            Dim ProgramDownload As Downloader_class = New Downloader_class(sRemoteFileToDownload, sTargetForDownloadUpdateFile, ProgressBar1, lblStatus, True, False, False)
             ProgramDownload = Nothing
 
             Return True

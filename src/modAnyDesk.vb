@@ -55,14 +55,13 @@ Module modAnyDesk
             sTextToWrite = sTextToWrite & " " & vbCrLf
             System.Diagnostics.Debug.Print(sTextToWrite)
 
-            Dim FILE_NAME As String = sLogFile
             Dim objWriter As StreamWriter
-            Dim objInfo As New System.IO.FileInfo(FILE_NAME)
+            Dim objInfo As New System.IO.FileInfo(sLogFile)
 
             If objInfo.Exists Then
-                objWriter = File.AppendText(FILE_NAME)
+                objWriter = File.AppendText(sLogFile)
             Else
-                objWriter = System.IO.File.CreateText(FILE_NAME)
+                objWriter = System.IO.File.CreateText(sLogFile)
             End If
 
             objWriter.Write(sTextToWrite)
