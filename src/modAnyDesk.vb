@@ -15,7 +15,7 @@ Module modAnyDesk
     Public gsAnyDeskVersion = ""
     Public gsComputerName = My.Computer.Name
     Public gsDomainName = GetMyDomainName()
-    Public gsIpAdress = GetIPv4Addresses()
+    Public gsIpAddress = GetIPv4Addresses()
     Public gsOS = My.Computer.Info.OSFullName
     Public gsUserName = My.User.Name.Substring(InStr(My.User.Name, "\"))
 
