@@ -38,7 +38,6 @@ Module modService
             ' Service names can be: IdmProv, IdmPushMe
 
             Dim sServiceStartupEXE As String = modProgram.DoubleQuoteMyPath(My.Application.Info.DirectoryPath & "\" & ServiceName & ".exe")
-            Dim sParamsDoubleQuotes As String = modProgram.DoubleQuoteMyPath(My.Application.Info.DirectoryPath)
             Dim TimeoutTimeSpan As TimeSpan = TimeSpan.FromSeconds(30) ' 30 Second Timeout
             ServiceCtrller = New ServiceProcess.ServiceController(ServiceName)
 
