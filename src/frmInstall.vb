@@ -297,7 +297,6 @@ Public Class frmInstall
                     SetStatus("Installing...", Color.Yellow)
 
                     'make the downloaded file easier to deal with
-                    Dim sRenamedInstallPath As String = Environment.GetEnvironmentVariable("TEMP") & "\rustdesk,host=support.example,key=YOUR_SERVER_KEY.exe"
                     IO.File.Copy(sTargetForDownloadUpdateFile, sRenamedInstallPath, True)
 
                     RunThisElevated(sRenamedInstallPath, "--silent-install", False, True, True)
